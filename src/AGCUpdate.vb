@@ -12,8 +12,8 @@ Public Class AGCUpdate
     Private MouseDownY As Integer
     Public RoleNumber As String
     Dim addressloc As Boolean
-    Dim phil_address As String = "http://203.0.113.10/AGClientPatch/"
-    Dim sing_address As String = "http://203.0.113.20/AGClientPatch/"
+    Dim phil_address As String = ConfigurationManager.AppSettings("phil_address")
+    Dim sing_address As String = ConfigurationManager.AppSettings("sing_address")
 
 
     Private Sub AGCUpdate_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
@@ -60,7 +60,7 @@ Public Class AGCUpdate
     End Sub
 
     Sub getpatchnote()
-        Dim address As String = "http://203.0.113.20/AGClientPatch/agcpatchnote.txt"
+        Dim address As String = sing_address & "agcpatchnote.txt"
         Dim client As System.Net.WebClient
         Dim reader As StreamReader
         Dim sourcecode As String
@@ -71,7 +71,7 @@ Public Class AGCUpdate
         TextBox1.Text = sourcecode
     End Sub
     Sub getpatchlist()
-        Dim address As String = "http://203.0.113.20/AGClientPatch/agclientlist.txt"
+        Dim address As String = sing_address & "agclientlist.txt"
         Dim client As System.Net.WebClient
         Dim reader As StreamReader
         Dim sourcecode As String
