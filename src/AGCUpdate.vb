@@ -68,6 +68,7 @@ Public Class AGCUpdate
         client = New System.Net.WebClient
         reader = New StreamReader(client.OpenRead(address))
         sourcecode = reader.ReadToEnd
+        reader.Close()
         TextBox1.Text = sourcecode
     End Sub
     Sub getpatchlist()
@@ -79,6 +80,7 @@ Public Class AGCUpdate
         client = New System.Net.WebClient
         reader = New StreamReader(client.OpenRead(address))
         sourcecode = reader.ReadToEnd
+        reader.Close()
         IO.File.WriteAllText("agclient.patch", sourcecode)
     End Sub
     Private Sub ProgChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)

@@ -26,6 +26,13 @@ Public Class AGCUpdateTests
         server.Kill()
     End Sub
 
+    <TearDown>
+    Public Sub RemoveFiles()
+        For Each name In {"agc.upd", "gameclient.log", Path.Combine(Application.StartupPath, "patch0.txt"), Path.Combine(Application.StartupPath, "patch1.txt")}
+            File.Delete(name)
+        Next
+    End Sub
+
     Private Shared Function ServerAnswers() As Boolean
         Try
             Using client As New WebClient
@@ -52,11 +59,62 @@ Public Class AGCUpdateTests
         Return form
     End Function
 
+    ' Clicks the patch button with agc.upd at the given index, dismisses "Patch Done", waits for the window to close
+    ' and for the game client to start, and returns what the stand-in server logged meanwhile.
+    Private Function Patch(datacenter As String, index As Integer) As String()
+        File.WriteAllText("agc.upd", index)
+        Dim form = OpenWindow()
+        CType(form.Controls("ComboBox1"), ComboBox).SelectedItem = datacenter
+        SyncLock serverLog
+            serverLog.Clear()
+        End SyncLock
+        Using dismiss As New Timer With {.Interval = 200}
+            AddHandler dismiss.Tick, Sub()
+                                         For Each other In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToArray()
+                                             other.Close()
+                                         Next
+                                     End Sub
+            dismiss.Start()
+            CType(form.Controls("btnPatchNow"), Button).PerformClick()
+            Assert.That(WaitFor(Function() form.IsDisposed), "the window did not close")
+        End Using
+        Assert.That(WaitFor(Function() File.Exists("gameclient.log")), "the game client was not started")
+        SyncLock serverLog
+            Return serverLog.ToArray()
+        End SyncLock
+    End Function
+
     <Test>
     Public Sub WindowShowsThePatchNotesWithPhilippinesSelected()
         Using form = OpenWindow()
             StringAssert.StartsWith("Patch notes from the stand-in patch server", form.Controls("TextBox1").Text)
             Assert.AreEqual("PHILIPPINES", CType(form.Controls("ComboBox1"), ComboBox).SelectedItem)
         End Using
+    End Sub
+
+    <Test>
+    Public Sub SingaporePatchesEveryPendingZipThenStartsTheClient()
+        Dim log = Patch("SINGAPORE", 0)
+        For Each name In {"patch0", "patch1"}
+            FileAssert.Exists(Path.Combine(Application.StartupPath, name & ".txt"))
+            Assert.That(log, Has.Some.Contains("SINGAPORE ""GET /AGClientPatch/" & name & ".zip"))
+        Next
+        Assert.That(log, Has.None.StartsWith("PHILIPPINES"))
+        Assert.AreEqual("2", File.ReadAllText("agc.upd"))
+        FileAssert.DoesNotExist("zip.zip")
+    End Sub
+
+    <Test>
+    Public Sub PhilippinesDownloadsFromItsOwnAddress()
+        Dim log = Patch("PHILIPPINES", 1)
+        Assert.That(log, Has.Some.Contains("PHILIPPINES ""GET /AGClientPatch/patch1.zip"))
+        Assert.That(log, Has.None.Contains("SINGAPORE ""GET /AGClientPatch/patch"))
+        Assert.AreEqual("2", File.ReadAllText("agc.upd"))
+    End Sub
+
+    <Test>
+    Public Sub UpToDateDownloadsNothingAndStartsTheClient()
+        Dim log = Patch("SINGAPORE", 2)
+        Assert.That(log, Has.None.Contains(".zip"))
     End Sub
 End Class
