@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Net
+Imports System.Reflection
 Imports NUnit.Framework
 
 ' The window as the program creates and shows it, against the stand-in patch server of stubs/.
@@ -84,6 +85,10 @@ Public Class AGCUpdateTests
         End SyncLock
     End Function
 
+    Private Shared Sub Mouse(form As Form, handler As String, button As MouseButtons, x As Integer, y As Integer)
+        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {New MouseEventArgs(button, 1, x, y, 0)})
+    End Sub
+
     <Test>
     Public Sub WindowShowsThePatchNotesWithPhilippinesSelected()
         Using form = OpenWindow()
@@ -116,5 +121,29 @@ Public Class AGCUpdateTests
     Public Sub UpToDateDownloadsNothingAndStartsTheClient()
         Dim log = Patch("SINGAPORE", 2)
         Assert.That(log, Has.None.Contains(".zip"))
+    End Sub
+
+    <Test>
+    Public Sub CancelUpdateClosesTheWindow()
+        Dim form = OpenWindow()
+        CType(form.Controls("Button1"), Button).PerformClick()
+        Assert.That(WaitFor(Function() form.IsDisposed))
+    End Sub
+
+    <Test>
+    Public Sub LeftButtonDragsTheWindowUntilReleased()
+        Using form = OpenWindow()
+            Dim start = form.Location
+            Mouse(form, "OnMouseDown", MouseButtons.Right, 10, 10)
+            Mouse(form, "OnMouseMove", MouseButtons.Right, 40, 40)
+            Assert.AreEqual(start, form.Location, "a right button does not drag")
+            Mouse(form, "OnMouseDown", MouseButtons.Left, 10, 10)
+            Mouse(form, "OnMouseMove", MouseButtons.Left, 30, 25)
+            Dim moved As New Point(start.X + 20, start.Y + 15)
+            Assert.AreEqual(moved, form.Location)
+            Mouse(form, "OnMouseUp", MouseButtons.Left, 30, 25)
+            Mouse(form, "OnMouseMove", MouseButtons.None, 50, 50)
+            Assert.AreEqual(moved, form.Location)
+        End Using
     End Sub
 End Class
