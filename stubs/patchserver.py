@@ -7,9 +7,9 @@ SINGAPORE. Each request is logged to stderr behind the name of the datacenter th
 """
 import functools, http.server, os, sys, tempfile, threading, zipfile
 
-root = tempfile.mkdtemp(prefix="agcpatch-")
+root = os.path.join(tempfile.gettempdir(), "agcpatch")
 folder = os.path.join(root, "AGClientPatch")
-os.mkdir(folder)
+os.makedirs(folder, exist_ok=True)
 with open(os.path.join(folder, "agcpatchnote.txt"), "w") as f:
     f.write("Patch notes from the stand-in patch server\r\n- patch0: first patch\r\n- patch1: second patch\r\n")
 with open(os.path.join(folder, "agclientlist.txt"), "w") as f:
