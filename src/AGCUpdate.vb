@@ -87,9 +87,7 @@ Public Class AGCUpdate
         Me.ProgressBar1.Value = e.ProgressPercentage
         Me.Label2.Text = "Downloading Patch: [ " & Me.UpdateName & " ] " & (String.Format("{0} MB's / {1} MB's. " & e.ProgressPercentage.ToString() & "%", (e.BytesReceived / 1024D / 1024D).ToString("0.00"), (e.TotalBytesToReceive / 1024D / 1024D).ToString("0.00")))
         If (e.BytesReceived = e.TotalBytesToReceive) Then
-            Me.wc.CancelAsync()
             RemoveHandler Me.wc.DownloadProgressChanged, New System.Net.DownloadProgressChangedEventHandler(AddressOf Me.ProgChanged)
-            Me.unzipthefile()
             Me.Label2.Text = "Patching.. Please wait.. this take a while.. dont exit."
         End If
     End Sub
@@ -127,6 +125,7 @@ Public Class AGCUpdate
             Me.UpdateName = Me.UpdateName.Split(" ".ToCharArray)(1)
             Me.wc = New System.Net.WebClient
             AddHandler Me.wc.DownloadProgressChanged, New System.Net.DownloadProgressChangedEventHandler(AddressOf Me.ProgChanged)
+            AddHandler Me.wc.DownloadFileCompleted, Sub() Me.unzipthefile()
             Me.wc.DownloadFileAsync(New Uri(location & Me.UpdateName), "zip.zip")
         Catch ex As System.Exception
             MsgBox("Patch Done", MsgBoxStyle.Information, "AGC Update")
