@@ -109,11 +109,11 @@ Public Class AGCUpdate
     End Sub
 
     Public Async Sub Cs_MainUpdate(ByVal location As String)
-        Await Task.Run(Sub() getpatchlist())
-        Task.WaitAll()
+        Dim currentUpdate As String = Nothing
         Try
+            Await Task.Run(Sub() getpatchlist())
+            Task.WaitAll()
             Me.Lines = System.IO.File.ReadAllLines("agclient.patch")
-            Dim currentUpdate As String
             Using reader As New System.IO.StreamReader("agc.upd")
                 currentUpdate = reader.ReadLine
             End Using
@@ -125,12 +125,20 @@ Public Class AGCUpdate
             Me.UpdateName = Me.UpdateName.Split(" ".ToCharArray)(1)
             Me.wc = New System.Net.WebClient
             AddHandler Me.wc.DownloadProgressChanged, New System.Net.DownloadProgressChangedEventHandler(AddressOf Me.ProgChanged)
-            AddHandler Me.wc.DownloadFileCompleted, Sub() Me.unzipthefile()
+            AddHandler Me.wc.DownloadFileCompleted, Sub(s, done)
+                                                        If done.Error IsNot Nothing Then
+                                                            MsgBox(done.Error.Message, MsgBoxStyle.Critical, "AGC Update")
+                                                        Else
+                                                            Me.unzipthefile()
+                                                        End If
+                                                    End Sub
             Me.wc.DownloadFileAsync(New Uri(location & Me.UpdateName), "zip.zip")
-        Catch ex As System.Exception
+        Catch ex As IndexOutOfRangeException When currentUpdate >= Me.Lines.Length
             MsgBox("Patch Done", MsgBoxStyle.Information, "AGC Update")
             Process.Start("AGC - Mimetix Gaming Client")
             Me.Close()
+        Catch ex As System.Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "AGC Update")
         End Try
     End Sub
 

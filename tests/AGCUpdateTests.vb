@@ -60,6 +60,21 @@ Public Class AGCUpdateTests
         Return form
     End Function
 
+    ' A started timer that closes each message box that the window shows, counting them in dialogsClosed.
+    Private dialogsClosed As Integer
+    Private Function DismissDialogs(form As Form) As Timer
+        Dim dismiss As New Timer With {.Interval = 200}
+        dialogsClosed = 0
+        AddHandler dismiss.Tick, Sub()
+                                     For Each other In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToArray()
+                                         dialogsClosed += 1
+                                         other.Close()
+                                     Next
+                                 End Sub
+        dismiss.Start()
+        Return dismiss
+    End Function
+
     ' Clicks the patch button with agc.upd at the given index, dismisses "Patch Done", waits for the window to close
     ' and for the game client to start, and returns what the stand-in server logged meanwhile.
     Private Function Patch(datacenter As String, index As Integer) As String()
@@ -69,13 +84,7 @@ Public Class AGCUpdateTests
         SyncLock serverLog
             serverLog.Clear()
         End SyncLock
-        Using dismiss As New Timer With {.Interval = 200}
-            AddHandler dismiss.Tick, Sub()
-                                         For Each other In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToArray()
-                                             other.Close()
-                                         Next
-                                     End Sub
-            dismiss.Start()
+        Using DismissDialogs(form)
             CType(form.Controls("btnPatchNow"), Button).PerformClick()
             Assert.That(WaitFor(Function() form.IsDisposed), "the window did not close")
         End Using
@@ -121,6 +130,20 @@ Public Class AGCUpdateTests
     Public Sub UpToDateDownloadsNothingAndStartsTheClient()
         Dim log = Patch("SINGAPORE", 2)
         Assert.That(log, Has.None.Contains(".zip"))
+    End Sub
+
+    <Test>
+    Public Sub AnErrorIsShownInsteadOfPatchDoneAndThePatchButtonWorksAgain()
+        ' agc.upd is missing
+        Using form = OpenWindow()
+            Dim button = CType(form.Controls("btnPatchNow"), Button)
+            Using DismissDialogs(form)
+                button.PerformClick()
+                Assert.That(WaitFor(Function() dialogsClosed > 0 AndAlso button.Enabled), "no message, or the patch button stayed off")
+            End Using
+            Assert.IsFalse(form.IsDisposed, "the window closed")
+            FileAssert.DoesNotExist("gameclient.log")
+        End Using
     End Sub
 
     <Test>
