@@ -49,6 +49,7 @@ Public Class AGCUpdate
     End Sub
 
     Private Sub btnPatchNow_Click(sender As Object, e As EventArgs) Handles btnPatchNow.Click
+        btnPatchNow.Enabled = False
         If ComboBox1.SelectedIndex = 0 Then
             Call Cs_MainUpdate(phil_address)
             addressloc = True
@@ -128,6 +129,7 @@ Public Class AGCUpdate
             AddHandler Me.wc.DownloadFileCompleted, Sub(s, done)
                                                         If done.Error IsNot Nothing Then
                                                             MsgBox(done.Error.Message, MsgBoxStyle.Critical, "AGC Update")
+                                                            btnPatchNow.Enabled = True
                                                         Else
                                                             Me.unzipthefile()
                                                         End If
@@ -139,6 +141,7 @@ Public Class AGCUpdate
             Me.Close()
         Catch ex As System.Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "AGC Update")
+            btnPatchNow.Enabled = True
         End Try
     End Sub
 

@@ -75,9 +75,9 @@ Public Class AGCUpdateTests
         Return dismiss
     End Function
 
-    ' Clicks the patch button with agc.upd at the given index, dismisses "Patch Done", waits for the window to close
-    ' and for the game client to start, and returns what the stand-in server logged meanwhile.
-    Private Function Patch(datacenter As String, index As Integer) As String()
+    ' Clicks the patch button (twice where asked) with agc.upd at the given index, dismisses "Patch Done", waits for
+    ' the window to close and for the game client to start, and returns what the stand-in server logged meanwhile.
+    Private Function Patch(datacenter As String, index As Integer, Optional clicks As Integer = 1) As String()
         File.WriteAllText("agc.upd", index)
         Dim form = OpenWindow()
         CType(form.Controls("ComboBox1"), ComboBox).SelectedItem = datacenter
@@ -85,7 +85,9 @@ Public Class AGCUpdateTests
             serverLog.Clear()
         End SyncLock
         Using DismissDialogs(form)
-            CType(form.Controls("btnPatchNow"), Button).PerformClick()
+            For click = 1 To clicks
+                CType(form.Controls("btnPatchNow"), Button).PerformClick()
+            Next
             Assert.That(WaitFor(Function() form.IsDisposed), "the window did not close")
         End Using
         Assert.That(WaitFor(Function() File.Exists("gameclient.log")), "the game client was not started")
@@ -107,13 +109,14 @@ Public Class AGCUpdateTests
     End Sub
 
     <Test>
-    Public Sub SingaporePatchesEveryPendingZipThenStartsTheClient()
-        Dim log = Patch("SINGAPORE", 0)
+    Public Sub SingaporePatchesEveryPendingZipOnceThenStartsTheClient()
+        Dim log = Patch("SINGAPORE", 0, clicks:=2)
         For Each name In {"patch0", "patch1"}
             FileAssert.Exists(Path.Combine(Application.StartupPath, name & ".txt"))
-            Assert.That(log, Has.Some.Contains("SINGAPORE ""GET /AGClientPatch/" & name & ".zip"))
+            Assert.That(log, Has.Exactly(1).Contains("SINGAPORE ""GET /AGClientPatch/" & name & ".zip"))
         Next
         Assert.That(log, Has.None.StartsWith("PHILIPPINES"))
+        Assert.That(log, Has.Exactly(3).Contains("GET /AGClientPatch/agclientlist.txt"), "one update at a time")
         Assert.AreEqual("2", File.ReadAllText("agc.upd"))
         FileAssert.DoesNotExist("zip.zip")
     End Sub
