@@ -10,6 +10,8 @@ Public Class AGCUpdateTests
 
     <OneTimeSetUp>
     Public Sub StartServer()
+        ' Opens the display before the server's process starts; opened while it starts, it sometimes fails under Mono.
+        Application.DoEvents()
         Environment.CurrentDirectory = TestContext.CurrentContext.TestDirectory
         server = New Process With {.StartInfo = New ProcessStartInfo("python3", "patchserver.py") With {.UseShellExecute = False, .RedirectStandardError = True}}
         AddHandler server.ErrorDataReceived, Sub(s, e)
