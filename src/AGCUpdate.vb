@@ -37,7 +37,6 @@ Public Class AGCUpdate
             MV.X = (MyBase.Location.X + (e.X - MouseDownX))
             MV.Y = (MyBase.Location.Y + (e.Y - MouseDownY))
             Me.Location = MV
-            MV = Nothing
         End If
     End Sub
     Private Sub AGCUpdate_Load(sender As Object, e As EventArgs) Handles MyBase.Load
