@@ -87,7 +87,7 @@ Public Class AGCUpdate
         Me.ProgressBar1.Value = e.ProgressPercentage
         Me.Label2.Text = "Downloading Patch: [ " & Me.UpdateName & " ] " & (String.Format("{0} MB's / {1} MB's. " & e.ProgressPercentage.ToString() & "%", (e.BytesReceived / 1024D / 1024D).ToString("0.00"), (e.TotalBytesToReceive / 1024D / 1024D).ToString("0.00")))
         If (e.BytesReceived = e.TotalBytesToReceive) Then
-            RemoveHandler Me.wc.DownloadProgressChanged, New System.Net.DownloadProgressChangedEventHandler(AddressOf Me.ProgChanged)
+            RemoveHandler Me.wc.DownloadProgressChanged, AddressOf Me.ProgChanged
             Me.Label2.Text = "Patching.. Please wait.. this take a while.. dont exit."
         End If
     End Sub
@@ -124,7 +124,7 @@ Public Class AGCUpdate
             Me.UpdateNum = Me.UpdateName.Split("".ToCharArray)(0)
             Me.UpdateName = Me.UpdateName.Split(" ".ToCharArray)(1)
             Me.wc = New System.Net.WebClient
-            AddHandler Me.wc.DownloadProgressChanged, New System.Net.DownloadProgressChangedEventHandler(AddressOf Me.ProgChanged)
+            AddHandler Me.wc.DownloadProgressChanged, AddressOf Me.ProgChanged
             AddHandler Me.wc.DownloadFileCompleted, Sub(s, done)
                                                         If done.Error IsNot Nothing Then
                                                             MsgBox(done.Error.Message, MsgBoxStyle.Critical, "AGC Update")
